@@ -1,0 +1,14 @@
+Module ClipboardFunction
+
+    Public Function GetClipboardText() As String
+        Dim cliptext As String
+        Dim clipdata As IDataObject = Clipboard.GetDataObject()
+        If clipdata.GetDataPresent(DataFormats.Text) Then
+            cliptext = CStr(clipdata.GetData(DataFormats.Text))
+        Else
+            cliptext = Nothing
+        End If
+        Return cliptext
+    End Function
+
+End Module

@@ -1,0 +1,3 @@
+Public Class Diagnostic
+
+End Class
