@@ -12,7 +12,7 @@ Module CheckLicense
     Public Function returnlicensekey(ByVal licensekey As String, ByVal uniquekey As String) As Boolean
         Try
             Dim stakey As String = String.Empty
-            Dim connString As String = "Data Source=SQL5007.Smarterasp.net;Initial Catalog=<database>;User Id=<user>;Password=<password>"
+            Dim connString As String = My.Settings.licenseserver
             Dim conn As SqlConnection
             conn = New SqlConnection(connString)
             conn.Open()
@@ -57,7 +57,7 @@ Module CheckLicense
     End Function
     Public Function checklicensevalidity(ByVal licensekey As String, ByVal uniquekey As String) As Boolean
         Dim stakey As String = String.Empty
-        Dim connString As String = "Data Source=SQL5007.Smarterasp.net;Initial Catalog=<database>;User Id=<user>;Password=<password>"
+        Dim connString As String = My.Settings.licenseserver
         Dim conn As SqlConnection
         conn = New SqlConnection(connString)
         Try
@@ -102,7 +102,7 @@ Module CheckLicense
     Public Function unregisterlicense(ByVal licensekey As String) As Boolean
         Try
 
-            Dim connString As String = "Data Source=SQL5007.Smarterasp.net;Initial Catalog=<database>;User Id=<user>;Password=<password>"
+            Dim connString As String = My.Settings.licenseserver
             Dim conn As SqlConnection
             conn = New SqlConnection(connString)
             conn.Open()

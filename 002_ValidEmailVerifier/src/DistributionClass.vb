@@ -70,7 +70,7 @@ Public Class DistributionClass
         End Select
         Return templist
     End Function
-    Function Calcuatearr(ByVal urllist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer) As ArrayList
+    Function Calcuatearr(ByVal urllist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer) As Chilkat.StringArray
         Dim isreverif As Boolean = My.Settings.reverification
         Dim templist As New ArrayList
         Try
@@ -87,9 +87,12 @@ Public Class DistributionClass
                 templist = calculatewithreverify(urllist, arrpos, totalconn, totalcount)
             End If
         Catch ex As Exception
-            templist = Nothing
+            templist = New ArrayList
         End Try
-        Return templist
+        Calcuatearr = New Chilkat.StringArray
+        For Each item As String In templist
+            Calcuatearr.Append(item)
+        Next
     End Function
 
 End Class

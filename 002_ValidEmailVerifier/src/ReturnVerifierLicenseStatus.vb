@@ -9,7 +9,7 @@ Imports Mibera.Fal
 Module ReturnVerifierLicenseStatus
     Public Function Returnlicensestatus(ByVal licensekey As String) As Boolean
         Try
-            Dim strConnection As String = "Data Source=YOUR_SERVER;Initial Catalog=YOUR_DATABASE;User Id=YOUR_USER;Password=YOUR_PASSWORD"
+            Dim strConnection As String = My.Settings.licenseserver
             Dim sqlConnection1 As New SqlConnection(strConnection)
             sqlConnection1.Open()
             Dim strQuery As String = "SELECT * FROM [vipsmtpuser2].[VerifierLicense] WHERE LicenseKey=@LicenseKey"
@@ -52,7 +52,7 @@ Module ReturnVerifierLicenseStatus
         Dim noofdayleft As String = "none"
         Dim totaldaysleft As Integer = 0
         Try
-            Dim strConnection As String = "Data Source=YOUR_SERVER;Initial Catalog=YOUR_DATABASE;User Id=YOUR_USER;Password=YOUR_PASSWORD"
+            Dim strConnection As String = My.Settings.licenseserver
             Dim sqlConnection1 As New SqlConnection(strConnection)
             sqlConnection1.Open()
             Dim strQuery As String = "SELECT * FROM [vipsmtpuser2].VerifierLicense WHERE LicenseKey=@LicenseKey"

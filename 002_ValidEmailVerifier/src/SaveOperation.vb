@@ -8,7 +8,7 @@ Module SaveOperation
     ''' the upgrade page opens only on Yes.
     ''' </summary>
     Public Function checklicensebeforesaving() As Boolean
-        If Checklicense() = False Then
+        If CheckLicense.Checklicense() = False Then
             If MsgBox("Save features is disabled in Valid Email Verifier Free Edition. Get the Valid Email Verifier Full Version to save the list in multiple formats (*.txt, *.csv, *.xls, *.rtf, *.html) now. Do you want to upgrade to Valid Email Verifier Full Version?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 System.Diagnostics.Process.Start("http://www.vendor-shop.example/BuyNow.aspx" & My.Settings.orderid)
             End If

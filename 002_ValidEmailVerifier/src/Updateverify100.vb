@@ -51,6 +51,39 @@ Public Class UpdateVerify100
         End Set
     End Property
 
+    ''' <summary>
+    ''' Writes one result into row ind of Form1.AdvTree1. The result starts with its code: 400 valid,
+    ''' 420 invalid, anything else test unsuccessful (shown as Valid, "looks valid"); the text after
+    ''' "|" is the detail cell. The row is counted into the totals and added to the status page.
+    ''' </summary>
+    Public Sub updateresult(ByVal ind As Integer, ByVal result As String)
+        Dim resultnode As Node = Form1.AdvTree1.Nodes(ind)
+        Dim status As String = "Valid"
+        Dim detail As String = ""
+        If result.Contains("|") Then detail = result.Substring(result.IndexOf("|") + 1)
+        If result.StartsWith("400") Then
+            resultnode.DataKeyString = "Valid"
+            totalvalid += 1
+        ElseIf result.StartsWith("420") Then
+            status = "Invalid"
+            resultnode.DataKeyString = "Invalid"
+            totalinvalid += 1
+        Else
+            resultnode.DataKeyString = "Unsuccessful"
+            totaltestunsuccessful += 1
+        End If
+        totallistcount += 1
+        Dim cells() As String = {status, detail, "Verify Email"}
+        For c As Integer = 0 To 2
+            If resultnode.Cells.Count > c + 3 Then
+                resultnode.Cells(c + 3).Text = cells(c)
+            Else
+                resultnode.Cells.Add(New Cell(cells(c)))
+            End If
+        Next
+        File.AppendAllText(statusfile, "<p>" & resultnode.Text & ": " & resultnode.DataKeyString & " " & detail & "</p>" & vbCrLf)
+    End Sub
+
     Public Sub Starttimer()
         timer1.Enabled = True
         timer1.Interval = 5000
@@ -70,9 +103,9 @@ Public Class UpdateVerify100
         ' Zero processed leaves the three bars unchanged, avoiding a division by zero.
         If totallistcount > 0 Then
             ' e.g. 40 valid of 160 processed: 100 / 160 * 40 = 25.
-            Form1.ProgressBar1.Position = 100 / totallistcount * totalvalid
-            Form1.ProgressBar2.Position = 100 / totallistcount * totalinvalid
-            Form1.ProgressBar3.Position = 100 / totallistcount * totaltestunsuccessful
+            Form1.ProgressBar1.Value = 100 / totallistcount * totalvalid
+            Form1.ProgressBar2.Value = 100 / totallistcount * totalinvalid
+            Form1.ProgressBar3.Value = 100 / totallistcount * totaltestunsuccessful
         End If
         ' The stored total is saved to user settings on every tick.
         My.Settings.totalverification += totallistcount
@@ -88,9 +121,9 @@ Public Class UpdateVerify100
         Form1.Label2.Text = "Bad Addresses: " & totalinvalid
         Form1.Label3.Text = "Looks Valid: " & totaltestunsuccessful
         If totallistcount > 0 Then
-            Form1.ProgressBar1.Position = 100 / totallistcount * totalvalid
-            Form1.ProgressBar2.Position = 100 / totallistcount * totalinvalid
-            Form1.ProgressBar3.Position = 100 / totallistcount * totaltestunsuccessful
+            Form1.ProgressBar1.Value = 100 / totallistcount * totalvalid
+            Form1.ProgressBar2.Value = 100 / totallistcount * totalinvalid
+            Form1.ProgressBar3.Value = 100 / totallistcount * totaltestunsuccessful
         End If
 
         timer1.Dispose()

@@ -3,7 +3,7 @@ Imports Mibera.Bal
 Imports Mibera.Fal
 
 ''' <summary>
-''' Runs the free 100% check over Form1.ListView1 on five background workers, plus a sixth worker
+''' Runs the free 100% check over Form1.AdvTree1 on five background workers, plus a sixth worker
 ''' that waits for all five and then restores the UI.
 ''' </summary>
 Public Class Verify100Free
@@ -26,7 +26,7 @@ Public Class Verify100Free
     ''' starts.
     ''' </summary>
     Public Sub startverify100()
-        If Form1.ListView1.Items.Count > 0 Then
+        If Form1.AdvTree1.Nodes.Count > 0 Then
             cancelflag = False
             DisableControl.disableall()
             Form1.ButtonItem14.Text = "Performing 100% Verification"
@@ -44,11 +44,11 @@ Public Class Verify100Free
             distri100.opermode = "verifyemail"
             ' Worker k gets the addresses that the ProgressChanged handlers write back to row i *
             ' 5 + k, so each array must hold rows k, k + 5, k + 10 and so on, in that order.
-            arr1 = distri100.calcuatearr(Form1.ListView1, 0, 5)
-            arr2 = distri100.calcuatearr(Form1.ListView1, 1, 5)
-            arr3 = distri100.calcuatearr(Form1.ListView1, 2, 5)
-            arr4 = distri100.calcuatearr(Form1.ListView1, 3, 5)
-            arr5 = distri100.calcuatearr(Form1.ListView1, 4, 5)
+            arr1 = distri100.calcuatearr(Form1.AdvTree1, 0, 5)
+            arr2 = distri100.calcuatearr(Form1.AdvTree1, 1, 5)
+            arr3 = distri100.calcuatearr(Form1.AdvTree1, 2, 5)
+            arr4 = distri100.calcuatearr(Form1.AdvTree1, 3, 5)
+            arr5 = distri100.calcuatearr(Form1.AdvTree1, 4, 5)
             MsgBox("You are using free version" & vbNewLine & "Free version can perform 100% verification for the first 20 email ID in the list.")
             updateverify100.starttimer()
             ' A worker is started only when it has work; with three rows, worker4 and worker5
@@ -326,14 +326,14 @@ skipper:
         If Form1.cancelflag Then
             DisableControl.enableall()
             MsgBox("Verification of Email address cancelled.")
-            Form1.ListView1.Refresh()
+            Form1.AdvTree1.Refresh()
             Form1.ButtonItem14.Text = "Status: Idle"
             updateverify100.closeall()
             ShowAlert.ShowLoadAlert("You can avoid checking the addresses that is marked as Valid/Invalid in the result column. disable rechecking will fasten the process.")
             updateverify100.showstatus()
         Else
             DisableControl.enableall()
-            Form1.ListView1.Refresh()
+            Form1.AdvTree1.Refresh()
             Form1.ButtonItem14.Text = "Status: Idle"
             updateverify100.closeall()
             Form1.showfreeversionnotification()

@@ -20,7 +20,7 @@ Public Class Verify100Paid
     Dim urluse As String = ""
     Public Sub startverify100(ByVal useurl As String)
         ' An empty list returns before any control is disabled, so nothing needs restoring.
-        If Form1.ListView1.Items.Count <= 0 Then
+        If Form1.AdvTree1.Nodes.Count <= 0 Then
             Exit Sub
         End If
         cancelflag = False
@@ -37,7 +37,7 @@ Public Class Verify100Paid
         distributionclass.limitedlicense = False
         distributionclass.opermode = "verifyemail"
         ' arr2 to arr5 are not refilled here. Each worker starts only when its array is non-empty.
-        arr1 = distributionclass.calcuatearr(Form1.ListView1, 0, 1) ' for worker1
+        arr1 = distributionclass.calcuatearr(Form1.AdvTree1, 0, 1) ' for worker1
 
         updateverify100.starttimer()
 
@@ -91,7 +91,7 @@ Public Class Verify100Paid
         End If
         Dim arr As Chilkat.StringArray = CType(e.Argument, Chilkat.StringArray)
 
-        Dim fal As New Realva.Fal.Fal
+        Dim fal As New Mibera.Fal.Fal
         Dim freeverify As New FreeVerify
         freeverify.urltouse = urluse
         Dim str As String
@@ -143,7 +143,7 @@ Public Class Verify100Paid
         End If
         Dim arr As Chilkat.StringArray = CType(e.Argument, Chilkat.StringArray)
 
-        Dim fal As New Realva.Fal.Fal
+        Dim fal As New Mibera.Fal.Fal
         Dim freeverify As New FreeVerify
         freeverify.urltouse = urluse
         Dim str As String
@@ -180,7 +180,7 @@ Public Class Verify100Paid
         End If
         Dim arr As Chilkat.StringArray = CType(e.Argument, Chilkat.StringArray)
 
-        Dim fal As New Realva.Fal.Fal
+        Dim fal As New Mibera.Fal.Fal
         Dim freeverify As New FreeVerify
         freeverify.urltouse = urluse
         Dim str As String
@@ -217,7 +217,7 @@ Public Class Verify100Paid
         End If
         Dim arr As Chilkat.StringArray = CType(e.Argument, Chilkat.StringArray)
 
-        Dim fal As New Realva.Fal.Fal
+        Dim fal As New Mibera.Fal.Fal
         Dim freeverify As New FreeVerify
         freeverify.urltouse = urluse
         Dim str As String
@@ -253,7 +253,7 @@ Public Class Verify100Paid
         End If
         Dim arr As Chilkat.StringArray = CType(e.Argument, Chilkat.StringArray)
 
-        Dim fal As New Realva.Fal.Fal
+        Dim fal As New Mibera.Fal.Fal
         Dim freeverify As New FreeVerify
         freeverify.urltouse = urluse
         Dim str As String
@@ -348,7 +348,7 @@ Public Class Verify100Paid
         If Form1.cancelflag Then
             DisableControl.enableall()
             MsgBox("Verification of Email address cancelled.")
-            Form1.ListView1.Refresh()
+            Form1.AdvTree1.Refresh()
             Form1.ButtonItem14.Text = "Status: Idle"
             updateverify100.closeall()
             ShowAlert.ShowLoadAlert("You can avoid checking the addresses that is marked as Valid/Invalid in the result column. disable rechecking will fasten the process.")
@@ -356,7 +356,7 @@ Public Class Verify100Paid
 
         Else
             DisableControl.enableall()
-            Form1.ListView1.Refresh()
+            Form1.AdvTree1.Refresh()
             Form1.ButtonItem14.Text = "Status: Idle"
             updateverify100.closeall()
             ShowAlert.ShowLoadAlert("Looks Valid addresses are marked as Valid by default. You can change this value from the Settings window.")

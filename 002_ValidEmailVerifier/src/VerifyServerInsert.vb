@@ -95,7 +95,7 @@ Public Class VerifyServerInsert
         ' transaction as the letter tables.
         unsuccessfullist = SeparateListAlphabetically.returnunsuccessfullist(allunsuccessfull)
 
-        Dim strconstring As String = "server=database.example;user=vevuser;database=avev;port=3306;password=YOUR_DB_PASSWORD"
+        Dim strconstring As String = My.Settings.verifydatabase
 
         Dim conn As New MySqlConnection(strconstring)
         Dim trans As MySqlTransaction = Nothing

@@ -102,7 +102,7 @@ Public Class verifyserver
         ' "", LastIndexOf gives -1 and Remove throws ArgumentOutOfRangeException; this line is
         ' outside the Try, so that exception reaches the caller.
         statement = statement.Remove(statement.LastIndexOf(" Union All "))
-        Dim strconstring As String = "server=database.example;user=vevuser;database=avev;port=3306;password=YOUR_DB_PASSWORD;Connection Timeout=15"
+        Dim strconstring As String = My.Settings.verifydatabase
         Dim conn As New MySqlConnection(strconstring)
         Try
             conn.Open()

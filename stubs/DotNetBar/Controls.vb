@@ -168,7 +168,7 @@ Namespace DevComponents.DotNetBar
     ''' <summary>A ribbon: a row of tab headers over the button page of the selected tab.</summary>
     Public Class RibbonControl
         Inherits Panel
-        Private ReadOnly header As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 30}
+        Private ReadOnly header As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 34}
         Friend ReadOnly Tabs As New List(Of RibbonTabItem)
 
         Public Sub New()
@@ -251,8 +251,13 @@ Namespace DevComponents.DotNetBar.Controls
         Public ReadOnly Property StyleMouseOver As New ItemStyle
     End Class
 
+    Public Class ElementStyle
+        Public Property [Class] As String
+    End Class
+
     Public Class TextBoxX
         Inherits TextBox
+        Public ReadOnly Property Border As New ElementStyle
     End Class
 
 End Namespace
