@@ -66,7 +66,8 @@ Public Class SavedList
             System.IO.Directory.CreateDirectory(newspacename)
         End If
         For Each foundFile As String In System.IO.Directory.GetFiles(newspacename)
-            afile = foundFile
+            ' Mono lists the files with "/" separators; the name is cut at the last backslash.
+            afile = foundFile.Replace("/", "\")
             ' Keeps the text between the last backslash and the last dot, so "...\Saved
             ' Project\list1.txt" becomes "list1".
             afile = afile.Substring(afile.LastIndexOf("\", StringComparison.CurrentCulture) + 1, afile.LastIndexOf(".", StringComparison.CurrentCulture) - afile.LastIndexOf("\", StringComparison.CurrentCulture) - 1)

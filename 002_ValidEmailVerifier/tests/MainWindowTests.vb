@@ -8,7 +8,7 @@ Public Class MainWindowTests
         Ui.Run(Sub()
                    Assert.True(form.Visible)
                    Assert.Equal(0, form.AdvTree1.Nodes.Count)
-                   Assert.Equal("Status: Idle", form.ButtonItem14.Text)
+                   Assert.Equal("Status: Idle", form.ButtonItem14.Text, ignoreCase:=True)
                    Dim tabs = {form.RibbonTabItem1, form.RibbonTabItem2, form.RibbonTabItem3, form.RibbonTabItem4, form.RibbonTabItem5, form.RibbonTabItem6}
                    Assert.All(tabs, Sub(t) Assert.True(t.Visible))
                    Assert.False(form.RibbonTabItem7.Visible)

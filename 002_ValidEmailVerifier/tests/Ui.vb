@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Threading
+Imports DevComponents.AdvTree
 Imports ValidEmailVerifier
 
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
@@ -36,11 +37,17 @@ Public Module Ui
     End Sub
 
     Public Sub Run(ByVal action As Action)
-        invoker.Invoke(action)
+        Run(Function()
+                action()
+                Return True
+            End Function)
     End Sub
 
+    ''' <summary>Runs f on the UI thread; a call still running after 60 s fails the test.</summary>
     Public Function Run(Of T)(ByVal f As Func(Of T)) As T
-        Return CType(invoker.Invoke(f), T)
+        Dim pending = invoker.BeginInvoke(f)
+        If Not pending.AsyncWaitHandle.WaitOne(60000) Then Throw New TimeoutException("The UI thread is still busy.")
+        Return CType(invoker.EndInvoke(pending), T)
     End Function
 
     ''' <summary>The main window, shown as the program shows it at start.</summary>
@@ -49,6 +56,49 @@ Public Module Ui
                        Global.ValidEmailVerifier.My.MyProject.Forms.Form1.Show()
                        Return Global.ValidEmailVerifier.My.MyProject.Forms.Form1
                    End Function)
+    End Function
+
+    ''' <summary>The main window with an empty list; no messages yet, dialogs closed, questions answered No.</summary>
+    Public Function Reset() As Form1
+        Dim form = Main()
+        Run(Sub() form.Newdeleteall())
+        Messages.Clear()
+        OnDialog = Nothing
+        Answer = DialogResult.No
+        Return form
+    End Function
+
+    ''' <summary>Types the path into an open or save file dialog and presses its button.</summary>
+    Public Sub FillFileDialog(ByVal dialog As Form, ByVal path As String)
+        Dim controls = dialog.Controls.Cast(Of Control)()
+        controls.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        Dim button = controls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+        dialog.BeginInvoke(New Action(AddressOf button.PerformClick))
+    End Sub
+
+    ''' <summary>Adds a row as the verifier leaves it: address, domain, name, then status, detail and stage.</summary>
+    Public Sub AddRow(ByVal form As Form1, ByVal address As String, Optional ByVal status As String = Nothing, Optional ByVal key As String = "")
+        Run(Sub()
+                Dim row As New Node(address) With {.DataKeyString = key}
+                row.Cells.Add(New Cell(address.Split("@"c).Last()))
+                row.Cells.Add(New Cell(address.Split("@"c).First()))
+                If status IsNot Nothing Then
+                    For Each text As String In {status, "detail", "Verify Email"}
+                        row.Cells.Add(New Cell(text))
+                    Next
+                End If
+                form.AdvTree1.Nodes.Add(row)
+            End Sub)
+    End Sub
+
+    Public Function Addresses(ByVal form As Form1) As String
+        Return Run(Function() String.Join(" ", form.AdvTree1.Nodes.Cast(Of Node).Select(Function(n) n.Text)))
+    End Function
+
+    Public Function TempFile(ByVal content As String, Optional ByVal extension As String = ".txt") As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
+        IO.File.WriteAllText(path, content)
+        Return path
     End Function
 
     ''' <summary>Waits (at most 60 s) until the condition, read on the UI thread, holds.</summary>
