@@ -42,8 +42,8 @@ Public Class Verify100Free
             distri100.limitedlicense = True
             distri100.licensecount = 19
             distri100.opermode = "verifyemail"
-            ' Worker k gets the addresses that the ProgressChanged handlers write back to row i *
-            ' 5 + k, so each array must hold rows k, k + 5, k + 10 and so on, in that order.
+            ' Worker k gets rows k, k + 5, k + 10 and so on; each entry "address,row" names the row
+            ' that the ProgressChanged handlers write its result to, so skipped rows move nothing.
             arr1 = distri100.calcuatearr(Form1.AdvTree1, 0, 5)
             arr2 = distri100.calcuatearr(Form1.AdvTree1, 1, 5)
             arr3 = distri100.calcuatearr(Form1.AdvTree1, 2, 5)
@@ -256,9 +256,8 @@ skipper:
     Private Sub worker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker1.ProgressChanged
         ' All five workers write their results through this one shared object.
         SyncLock updateverify100
-            ' Maps a position back to a list row: for worker1 (offset 0), i = 3 gives row 15; the
-            ' same position in worker4 gives 3 * 5 + 3 = 18.
-            updateverify100.updateresult(CInt((e.ProgressPercentage * 5)), e.UserState.ToString)
+            ' Maps a position back to its list row, the number after the comma of the entry.
+            updateverify100.updateresult(CInt(arr1.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         ' Copies the form's cancel request to the flag that the workers check before each address.
         cancelflag = Form1.cancelflag
@@ -267,7 +266,7 @@ skipper:
 
     Private Sub worker2_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker2.ProgressChanged
         SyncLock updateverify100
-            updateverify100.updateresult(CInt((e.ProgressPercentage * 5) + 1), e.UserState.ToString)
+            updateverify100.updateresult(CInt(arr2.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag
 
@@ -275,7 +274,7 @@ skipper:
 
     Private Sub worker3_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker3.ProgressChanged
         SyncLock updateverify100
-            updateverify100.updateresult(CInt((e.ProgressPercentage * 5) + 2), e.UserState.ToString)
+            updateverify100.updateresult(CInt(arr3.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag
 
@@ -283,7 +282,7 @@ skipper:
 
     Private Sub worker4_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker4.ProgressChanged
         SyncLock updateverify100
-            updateverify100.updateresult(CInt((e.ProgressPercentage * 5) + 3), e.UserState.ToString)
+            updateverify100.updateresult(CInt(arr4.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag
 
@@ -291,7 +290,7 @@ skipper:
 
     Private Sub worker5_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker5.ProgressChanged
         SyncLock updateverify100
-            updateverify100.updateresult(CInt((e.ProgressPercentage * 5) + 4), e.UserState.ToString)
+            updateverify100.updateresult(CInt(arr5.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag
 

@@ -282,9 +282,9 @@ Public Class Verify100Paid
     Private Sub worker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles worker1.ProgressChanged
         SyncLock updateverify100
 
-            ' worker1's index is passed unchanged, matching arr1 as built by calcuatearr with
-            ' arguments 0 and 1.
-            updateverify100.updateresult(e.ProgressPercentage, e.UserState.ToString)
+            ' The entry at worker1's index names its list row after the comma, so rows skipped by
+            ' calcuatearr move nothing.
+            updateverify100.updateresult(CInt(arr1.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag
     End Sub

@@ -21,11 +21,14 @@ Public Module Ui
     Sub New()
         ' The UI thread touches no field of this module until its initialisation has finished.
         Dim ready As New ManualResetEvent(False)
-        Dim created As New Control
+        Dim created As Control = Nothing
         Dim uithread As New Thread(Sub()
+                                       ' The first control made sets the thread that workers report back to.
+                                       created = New Control
                                        created.CreateControl()
                                        Dim dismisser As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
                                        AddHandler dismisser.Tick, AddressOf Dismiss
+                                       AddHandler Application.ThreadException, Sub(s, e) Messages.Add("Exception: " & e.Exception.ToString())
                                        ready.Set()
                                        Application.Run()
                                    End Sub)
