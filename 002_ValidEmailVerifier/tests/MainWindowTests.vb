@@ -14,12 +14,12 @@ Public Class MainWindowTests
                    Assert.False(form.RibbonTabItem7.Visible)
                    DisableControl.Disableall()
                    Assert.All(tabs, Sub(t) Assert.False(t.Visible))
-                   Assert.True(form.RibbonTabItem7.Visible AndAlso form.RibbonTabItem7.Selected)
+                   Assert.True(form.RibbonTabItem7.Visible AndAlso form.RibbonTabItem7.Page.Visible)
                    Assert.False(form.Office2007StartButton1.Enabled)
                    DisableControl.Enableall()
                    Assert.All(tabs, Sub(t) Assert.True(t.Visible))
                    Assert.False(form.RibbonTabItem7.Visible)
-                   Assert.True(form.RibbonTabItem1.Selected)
+                   Assert.True(form.RibbonTabItem1.Page.Visible)
                End Sub)
     End Sub
 End Class

@@ -152,7 +152,6 @@ Namespace DevComponents.DotNetBar
 
         Public Overloads Sub Show(ByVal activate As Boolean)
             Show()
-            If Not activate AndAlso Owner IsNot Nothing Then Owner.Activate()
             If AutoClose Then
                 closetimer.Interval = Math.Max(1, AutoCloseTimeOut) * 1000
                 closetimer.Start()
@@ -214,12 +213,6 @@ Namespace DevComponents.DotNetBar
                 Header.Visible = value
                 If Not value Then Page.Visible = False
             End Set
-        End Property
-
-        Public ReadOnly Property Selected As Boolean
-            Get
-                Return Page.Visible
-            End Get
         End Property
 
         Public Sub [Select]()
