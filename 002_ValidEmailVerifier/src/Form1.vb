@@ -23,9 +23,9 @@ Public Class Form1
         extract.Startextraction(filename, AdvTree1)
     End Sub
 
+    ''' <summary>A CSV file is read as text: every address in it is extracted.</summary>
     Public Sub Importcsvfile(ByVal filename As String)
-        Dim extract As New ExtractFunction
-        extract.Startextraction(filename, AdvTree1)
+        Extractfromtextfile(filename)
     End Sub
 
     Public Sub Importexcelfromfile(ByVal filename As String)
