@@ -655,8 +655,8 @@ Public Class SortableListView
             Else
                 If savetestunsuccessful = True Then
                     tabstring = Items(i).Text
-                    ' Untested rows have no subitems 4 or 5, so only three fields are written.
-                    tabstring = tabstring + "," + Items(i).SubItems(2).Text + "," + "Not Tested"
+                    ' Untested rows have no subitems 4 or 5, so only four fields are written.
+                    tabstring = tabstring + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + "," + "Not Tested"
                     savetoit.WriteLine(tabstring)
                 End If
             End If
@@ -754,8 +754,7 @@ Public Class SortableListView
 
             Dim mydomain As String = ""
             Dim myemail As String = ""
-            Dim num As Integer
-            Items.Add(singlepiece)
+            Dim added As ListViewItem = Items.Add(singlepiece)
 
             If singlepiece.Contains("@") Then
 
@@ -770,9 +769,9 @@ Public Class SortableListView
 
             End If
 
-            num = Items.Count
-            Items(num - 1).SubItems.Add(mydomain)
-            Items(num - 1).SubItems.Add(myemail)
+            ' A sorted list inserts the row at its sorted place, so the subitems go to the row itself.
+            added.SubItems.Add(mydomain)
+            added.SubItems.Add(myemail)
 
         Next
 

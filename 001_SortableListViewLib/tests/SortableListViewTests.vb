@@ -104,6 +104,12 @@ Public Class SortableListViewTests
         Assert.Equal({"john@example.com", "example.com", "john"}, list.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
         Assert.Equal({"nobody", "Can't retrieve", "Can't retrieve"}, list.Items(1).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
         Assert.Equal("", list.Items(2).Text)
+        ' In a sorted list each new row keeps its own domain and name.
+        Dim sorted = NewList()
+        sorted.SortStyle = SortableListView.SortStyles.SortSelectedColumn
+        sorted.ClickHeader(0)
+        sorted.addall("c@z.com,a@y.com,b@x.com")
+        Assert.Equal("a@y.com|y.com|a b@x.com|x.com|b c@z.com|z.com|c", String.Join(" ", sorted.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))))
     End Sub
 
     <Fact>
@@ -163,7 +169,7 @@ Public Class SortableListViewTests
                       "v@x.com,x.com,v,Valid,mx,Verify Email",
                       "l@x.com,x.com,l,Looks Valid,mx,Verify Email",
                       "b@x.com,x.com,b,Looks Valid,mx,Verify Email",
-                      "u@x.com,u,Not Tested"}, IO.File.ReadAllLines(file))
+                      "u@x.com,x.com,u,Not Tested"}, IO.File.ReadAllLines(file))
         list.savevalidashtml(file, False, True, False, True)
         Dim html = IO.File.ReadAllText(file)
         Assert.Contains("i</TD><TD>Invalid</TD></TR>", html)
