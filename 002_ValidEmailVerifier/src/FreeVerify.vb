@@ -15,7 +15,7 @@ Public Class FreeVerify
         Dim answer As String = Nothing
         Using http As New Chilkat.Http
             http.UseBgThread = True
-            http.QuickGetStr(url & Emailid.Split(",")(0))
+            http.QuickGetStr(url & Uri.EscapeDataString(Emailid.Split(",")(0)))
             While http.BgTaskRunning
                 http.SleepMs(100)
             End While

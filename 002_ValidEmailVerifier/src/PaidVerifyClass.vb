@@ -36,9 +36,9 @@ Public Class PaidVerifyClass
             Dim finalresult As String
             http.UseBgThread = True
             paidurl = Urltouse
-            ' The address is appended as-is to Urltouse, so that URL must end where the address
-            ' belongs.
-            http.QuickGetStr(paidurl & emailid)
+            ' The address is appended, URL-encoded, to Urltouse, so that URL must end where the
+            ' address belongs.
+            http.QuickGetStr(paidurl & Uri.EscapeDataString(emailid))
             ' Polls every 100 ms until the request finishes, so this method blocks its calling
             ' thread for each check.
             While http.BgTaskRunning = True

@@ -28,7 +28,8 @@ Public Class ProcessDynamo
 
         Next
 
-        batchWrite.ExecuteAsync()
+        batchWrite.ExecuteAsync().Wait()
+        dynamoDBClient.Dispose()
 
     End Sub
 

@@ -13,20 +13,18 @@ Public Class SavedList
     End Sub
     Private Sub ButtonX1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonX1.Click
         ' The name of each selected row is added to the folder path. Selecting "list1" gives
-        ' ...\Saved Project\list1.txt here and ...\Saved Project\Value\list1value.txt in the
-        ' second path.
+        ' ...\Saved Project\list1.txt.
         Dim newvaluefilepath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VEVData" & "\"
         newvaluefilepath = newvaluefilepath & "Saved Project" & "\"
         Dim newvaluefilepath2 As String = newvaluefilepath & "Value" & "\"
 
-        For Each item As ListViewItem In SavedListView1.SelectedItems
-            newvaluefilepath = newvaluefilepath & item.Text & ".txt"
-            newvaluefilepath2 = newvaluefilepath2 & item.Text & "value.txt"
-        Next
-        ' The main window is cleared first so that the loaded file replaces the current list
+        If SavedListView1.SelectedItems.Count = 0 Then Exit Sub
+        ' The main window is cleared first so that the loaded files replace the current list
         ' instead of adding to it. Totals are recalculated only after the load.
         Form1.Newdeleteall()
-        Form1.Openfromtextfile(newvaluefilepath)
+        For Each item As ListViewItem In SavedListView1.SelectedItems
+            Form1.Openfromtextfile(newvaluefilepath & item.Text & ".txt")
+        Next
         Form1.Calculatetotal()
     End Sub
 
@@ -38,19 +36,17 @@ Public Class SavedList
             newvaluefilepath = newvaluefilepath & "Saved Project" & "\"
             newvaluefilepath2 = newvaluefilepath & "Value" & "\"
             For Each item As ListViewItem In SavedListView1.SelectedItems
-                newvaluefilepath = newvaluefilepath & item.Text & ".txt"
-                newvaluefilepath2 = newvaluefilepath2 & item.Text & "value.txt"
                 Me.SavedListView1.Items.Remove(item)
-            Next
-            ' If a delete fails, the error is shown in a message box. The rows have already been
-            ' removed from the list at this point.
-            Try
-                System.IO.File.Delete(newvaluefilepath)
-                System.IO.File.Delete(newvaluefilepath2)
+                ' If a delete fails, the error is shown in a message box. The row has already been
+                ' removed from the list at this point.
+                Try
+                    System.IO.File.Delete(newvaluefilepath & item.Text & ".txt")
+                    System.IO.File.Delete(newvaluefilepath2 & item.Text & "value.txt")
 
-            Catch ex As Exception
-                MsgBox(ex.Message)
-            End Try
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                End Try
+            Next
 
         End If
     End Sub

@@ -18,12 +18,14 @@ Public Class UpdateVerify100
     Private totalvalid As Integer
     Private totalinvalid As Integer
     Private totaltestunsuccessful As Integer
+    Private savedcount As Integer
     Private WithEvents timer1 As New System.Windows.Forms.Timer
     Private statusfile As String = ""
     Protected disposed As Boolean
     Public WriteOnly Property Totcount() As Integer
         Set(ByVal value As Integer)
             totallistcount = value
+            savedcount = value
 
         End Set
     End Property
@@ -107,8 +109,10 @@ Public Class UpdateVerify100
             Form1.ProgressBar2.Value = 100 / totallistcount * totalinvalid
             Form1.ProgressBar3.Value = 100 / totallistcount * totaltestunsuccessful
         End If
-        ' The stored total is saved to user settings on every tick.
-        My.Settings.totalverification += totallistcount
+        ' The stored total is saved to user settings on every tick, with only the rows counted
+        ' since the last save added.
+        My.Settings.totalverification += totallistcount - savedcount
+        savedcount = totallistcount
         My.Settings.Save()
     End Sub
     Public Sub Closeall()
@@ -127,7 +131,7 @@ Public Class UpdateVerify100
         End If
 
         timer1.Dispose()
-        My.Settings.totalverification += totallistcount
+        My.Settings.totalverification += totallistcount - savedcount
         My.Settings.Save()
     End Sub
     ''' <summary>

@@ -259,12 +259,13 @@ Public Class VerifyServerInsert
         Catch ex As Exception
             MsgBox(ex.Message)
             ' If Open or BeginTransaction failed, trans is still Nothing, so Rollback throws and
-            ' this inner Catch absorbs it.
+            ' this inner Catch shows that error in turn.
             Try
                 trans.Rollback()
             Catch ex1 As Exception
-                MsgBox(ex.Message)
+                MsgBox(ex1.Message)
             End Try
+            conn.Close()
         End Try
     End Sub
 

@@ -35,7 +35,6 @@ Public Class Wizard
                     OpenFileDialog1.Filter = "Text File (*.txt)|*.txt"
                     OpenFileDialog1.ShowDialog()
                     If OpenFileDialog1.FileName IsNot Nothing AndAlso String.IsNullOrEmpty(OpenFileDialog1.FileName) Then Exit Sub
-                    GroupBox2.Visible = True
                     ' The tree stays hidden while the extraction fills it. If the call throws,
                     ' Show is not reached.
                     Form1.AdvTree1.Hide()

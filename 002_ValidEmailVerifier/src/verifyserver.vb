@@ -99,8 +99,8 @@ Public Class verifyserver
         ' addresses appear in the union.
         Dim statement As String = listtoquery(alist, "a") + listtoquery(blist, "b") + listtoquery(clist, "c") + listtoquery(dlist, "d") + listtoquery(elist, "e") + listtoquery(flist, "f") + listtoquery(glist, "g") + listtoquery(hlist, "h") + listtoquery(ilist, "i") + listtoquery(jlist, "j") + listtoquery(klist, "k") + listtoquery(llist, "l") + listtoquery(mlist, "m") + listtoquery(nlist, "n") + listtoquery(olist, "o") + listtoquery(plist, "p") + listtoquery(qlist, "q") + listtoquery(rlist, "r") + listtoquery(slist, "s") + listtoquery(tlist, "t") + listtoquery(ulist, "u") + listtoquery(vlist, "v") + listtoquery(wlist, "w") + listtoquery(xlist, "x") + listtoquery(ylist, "y") + listtoquery(zlist, "z") + listtoquery(numlist, "num")
         ' Strips the separator left after the last SELECT. If every list is empty the statement is
-        ' "", LastIndexOf gives -1 and Remove throws ArgumentOutOfRangeException; this line is
-        ' outside the Try, so that exception reaches the caller.
+        ' "" and there is nothing to look up.
+        If statement = "" Then Return returnlist
         statement = statement.Remove(statement.LastIndexOf(" Union All "))
         Dim strconstring As String = My.Settings.verifydatabase
         Dim conn As New MySqlConnection(strconstring)
@@ -151,6 +151,7 @@ Public Class verifyserver
             conn.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
+            conn.Close()
         End Try
 
         Return returnlist

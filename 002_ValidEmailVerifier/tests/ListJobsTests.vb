@@ -129,18 +129,23 @@ Public Class ListJobsTests
         Ui.AddRow(form, "b@y.org")
         Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VEVData\Saved Project\"
         Ui.Run(Sub() SaveProject.checksave(True))
-        Dim before = IO.Directory.GetFiles(folder.Replace("\", "/")).Length
         Dim project = IO.Path.GetFileNameWithoutExtension(IO.Directory.GetFiles(folder.Replace("\", "/")).OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last())
         Assert.True(IO.File.Exists(folder & "Value\" & project & "value.txt"))
-        Ui.Run(Sub() form.Newdeleteall())
-        Dim listed As String() = Nothing
+        Dim second = "second " & Guid.NewGuid().ToString("N")
+        IO.File.WriteAllText(folder & second & ".txt", "c@z.net" & vbCrLf)
+        IO.File.WriteAllText(folder & "Value\" & second & "value.txt", "")
+        Dim before = IO.Directory.GetFiles(folder.Replace("\", "/")).Length
+        Dim listed As String() = Nothing, keptwithoutselection As String = Nothing
         Ui.OnDialog = Sub(f)
                           Dim saved = TryCast(f, SavedList)
                           If saved Is Nothing OrElse listed IsNot Nothing Then Return
-                          Dim row = saved.SavedListView1.Items.Cast(Of ListViewItem).First(Function(i) i.Text = project)
-                          listed = row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
-                          row.Selected = True
+                          Dim rows = saved.SavedListView1.Items.Cast(Of ListViewItem).Where(Function(i) i.Text = project OrElse i.Text = second).ToList()
+                          listed = rows.First(Function(i) i.Text = project).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
                           saved.BeginInvoke(New Action(Sub()
+                                                           ' Load with no row selected keeps the list.
+                                                           saved.ButtonX1.PerformClick()
+                                                           keptwithoutselection = String.Join(" ", form.AdvTree1.Nodes.Cast(Of Node).Select(Function(n) n.Text))
+                                                           rows.ForEach(Sub(r) r.Selected = True)
                                                            saved.ButtonX1.PerformClick()
                                                            saved.ButtonX2.PerformClick()
                                                            saved.Close()
@@ -150,10 +155,14 @@ Public Class ListJobsTests
         Assert.Equal(4, listed.Length)
         Assert.True(DateTime.Parse(listed(1)) > DateTime.Now.AddMinutes(-5))
         Assert.Equal("2", listed(3))
-        Assert.Equal("a@x.com b@y.org", Ui.Addresses(form))
-        Assert.False(IO.File.Exists(folder & project & ".txt"))
-        Assert.False(IO.File.Exists(folder & "Value\" & project & "value.txt"))
-        Assert.Equal(before - 1, IO.Directory.GetFiles(folder.Replace("\", "/")).Length)
+        Assert.Equal("a@x.com b@y.org", keptwithoutselection)
+        Assert.Equal({"a@x.com", "b@y.org", "c@z.net"}, Ui.Addresses(form).Split(" "c).OrderBy(Function(a) a))
+        Assert.Equal({"Successfully extracted all emails.", "Successfully extracted all emails."}, Ui.Messages)
+        For Each name In {project, second}
+            Assert.False(IO.File.Exists(folder & name & ".txt"))
+            Assert.False(IO.File.Exists(folder & "Value\" & name & "value.txt"))
+        Next
+        Assert.Equal(before - 2, IO.Directory.GetFiles(folder.Replace("\", "/")).Length)
     End Sub
 
     <Fact>

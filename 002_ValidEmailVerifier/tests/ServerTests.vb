@@ -65,11 +65,12 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub AnEmptyListInsertsNothingAndCannotBeLookedUp()
+    Public Sub AnEmptyListInsertsNothingAndFindsNothing()
         Ui.Reset()
         Ui.Run(Sub() Call New VerifyServerInsert().insertintodatabase(New ArrayList, New ArrayList))
         Assert.Empty(Ui.Messages)
-        Assert.Throws(Of ArgumentOutOfRangeException)(Function() New verifyserver().startserververify(New ArrayList))
+        Assert.Empty(New verifyserver().startserververify(New ArrayList))
+        Assert.Empty(Ui.Messages)
     End Sub
 
     <Fact>

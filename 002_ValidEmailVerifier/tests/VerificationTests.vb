@@ -169,10 +169,15 @@ Public Class VerificationTests
         Assert.Equal("Valid|mx.x.com|Verify Email|Valid", Row(form, 0))
         Assert.Equal("Invalid||Verify Email|Invalid", Row(form, 1))
         Assert.Equal("Valid|timeout|again|Verify Email|Unsuccessful", Row(form, 2))
+        ' A timer tick saves the running count; the stored total grows by the three rows once.
+        Dim total = settings.totalverification
+        Ui.Run(Sub() update.Starttimer())
+        Ui.WaitFor(Function() form.labelcurrent.Text = "Current: 3")
         Ui.Run(Sub()
                    update.Closeall()
                    Assert.Equal({"Current: 3", "Valid Addresses: 1", "Bad Addresses: 1", "Looks Valid: 1"}, {form.labelcurrent.Text, form.Label1.Text, form.Label2.Text, form.Label3.Text})
                End Sub)
+        Assert.Equal(total + 3, settings.totalverification)
     End Sub
 
     <Fact>
