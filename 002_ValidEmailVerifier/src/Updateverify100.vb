@@ -25,7 +25,6 @@ Public Class UpdateVerify100
     Public WriteOnly Property Totcount() As Integer
         Set(ByVal value As Integer)
             totallistcount = value
-            savedcount = value
 
         End Set
     End Property

@@ -8,10 +8,6 @@ Namespace DevComponents.AdvTree
         Friend Owner As Node
         Private m_text As String
 
-        Public Sub New()
-            Me.New("")
-        End Sub
-
         Public Sub New(ByVal text As String)
             m_text = text
         End Sub
