@@ -107,7 +107,7 @@ Public Class SortableListView
     ''' <summary>
     ''' Same comparison as SelectedColumnSorter, but always on column 0, the address text.
     ''' </summary>
-    Private Class SelectedColumnSorter2
+    Private Class AddressColumnSorter
         Implements IComparer
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
@@ -147,7 +147,7 @@ Public Class SortableListView
     ''' <summary>
     ''' Same comparison, always on column 1, the domain subitem that addall adds.
     ''' </summary>
-    Private Class SelectedColumnSorter3
+    Private Class DomainColumnSorter
         Implements IComparer
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
@@ -188,7 +188,7 @@ Public Class SortableListView
     ''' Same comparison, always on column 3, the status text set by the mark methods. The list must
     ''' have at least four columns, since that column's alignment is read.
     ''' </summary>
-    Private Class SelectedColumnSorter4
+    Private Class StatusColumnSorter
         Implements IComparer
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
@@ -282,11 +282,11 @@ Public Class SortableListView
                 Case SortStyles.SortSelectedColumn
                     Me.ListViewItemSorter = New SelectedColumnSorter()
                 Case SortStyles.sortselectedcolumn2
-                    Me.ListViewItemSorter = New SelectedColumnSorter2()
+                    Me.ListViewItemSorter = New AddressColumnSorter()
                 Case SortStyles.sortselectedcolumn3
-                    Me.ListViewItemSorter = New SelectedColumnSorter3()
+                    Me.ListViewItemSorter = New DomainColumnSorter()
                 Case SortStyles.sortselectedcolumn4
-                    Me.ListViewItemSorter = New SelectedColumnSorter4()
+                    Me.ListViewItemSorter = New StatusColumnSorter()
             End Select
         End Set
     End Property
@@ -310,10 +310,7 @@ Public Class SortableListView
     Public Sub savevalidastext(ByVal filename As String, ByVal savevalid As Boolean, ByVal savebad As Boolean, ByVal savelooksvalid As Boolean, ByVal savetestunsuccessful As Boolean)
 
         Dim i As Integer
-        Dim commanagit As Boolean = False
         Dim savetoit As IO.StreamWriter
-
-        Dim TorF As Boolean = False
 
         ' CreateText replaces any existing file of this name.
         savetoit = IO.File.CreateText(filename)
@@ -359,9 +356,6 @@ Public Class SortableListView
         Dim k As Integer
         Dim columnnumber As Integer
         Dim rowcount As Integer
-
-        Dim TorF As Boolean = False
-        Dim TorF2 As Boolean = False
 
         savetoit = IO.File.CreateText(filename)
 
@@ -520,31 +514,25 @@ Public Class SortableListView
         Dim i As Integer
         Dim savetoit As IO.StreamWriter
 
-        Dim tabstring As String = ""
-
         savetoit = IO.File.CreateText(filename)
 
 
         For i = 0 To Items.Count - 1
             If Items(i).SubItems.Count > 3 Then
                 If savevalid = True AndAlso Items(i).SubItems(3).Text = "Valid" AndAlso Items(i).ForeColor = Color.DarkGreen Then
-                    tabstring = Items(i).Text
-                    savetoit.WriteLine(tabstring)
+                    savetoit.WriteLine(Items(i).Text)
                 End If
                 If savebad = True AndAlso Items(i).SubItems(3).Text = "Invalid" Then
-                    tabstring = Items(i).Text
-                    savetoit.WriteLine(tabstring)
+                    savetoit.WriteLine(Items(i).Text)
                 End If
                 If savelooksvalid = True Then
                     If Items(i).ForeColor = Color.Blue Then
-                        tabstring = Items(i).Text
-                        savetoit.WriteLine(tabstring)
+                        savetoit.WriteLine(Items(i).Text)
                     End If
                 End If
             Else
                 If savetestunsuccessful = True Then
-                    tabstring = Items(i).Text
-                    savetoit.WriteLine(tabstring)
+                    savetoit.WriteLine(Items(i).Text)
                 End If
             End If
         Next
@@ -584,10 +572,10 @@ Public Class SortableListView
     Public Sub insertvalue(ByVal valuefilename As String, ByVal insertparam As String)
 
         ' AppendText creates the file if it does not exist and adds one line at the end.
-        Dim writer5 As IO.StreamWriter = IO.File.AppendText(valuefilename)
-        writer5.WriteLine(insertparam)
-        writer5.Close()
-        writer5 = Nothing
+        Dim writer As IO.StreamWriter = IO.File.AppendText(valuefilename)
+        writer.WriteLine(insertparam)
+        writer.Close()
+        writer = Nothing
     End Sub
 
 
@@ -602,13 +590,13 @@ Public Class SortableListView
             System.IO.Directory.CreateDirectory(createfilepath)
         End If
 
-        Dim savetestit As IO.StreamWriter
+        Dim savetoit As IO.StreamWriter
 
         ' Creates the file empty, or empties an existing one, once its folder exists.
-        savetestit = IO.File.CreateText(savefilename)
+        savetoit = IO.File.CreateText(savefilename)
 
-        savetestit.Close()
-        savetestit = Nothing
+        savetoit.Close()
+        savetoit = Nothing
 
     End Sub
 
@@ -616,12 +604,7 @@ Public Class SortableListView
     Public Sub savevalidascsv(ByVal filename As String, ByVal savevalid As Boolean, ByVal savebad As Boolean, ByVal savelooksvalid As Boolean, ByVal savetestunsuccessful As Boolean)
 
         Dim i As Integer
-        Dim commanagit As Boolean = False
         Dim savetoit As IO.StreamWriter
-
-        Dim tabstring As String = ""
-
-        Dim TorF As Boolean = False
 
         savetoit = IO.File.CreateText(filename)
 
@@ -632,32 +615,27 @@ Public Class SortableListView
         For i = 0 To Items.Count - 1
             If Items(i).SubItems.Count > 3 Then
                 If savevalid = True AndAlso Items(i).SubItems(3).Text = "Valid" AndAlso Items(i).ForeColor = Color.DarkGreen Then
-                    tabstring = Items(i).Text
                     ' Every mark method leaves six subitems, so tested rows always have indexes 4
                     ' and 5.
-                    savetoit.WriteLine(tabstring + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text _
+                    savetoit.WriteLine(Items(i).Text + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text _
                               + ",Valid," + Items(i).SubItems(4).Text + "," + Items(i).SubItems(5).Text)
                 End If
                 If savebad = True AndAlso Items(i).SubItems(3).Text = "Invalid" Then
-                    tabstring = Items(i).Text
-                    savetoit.WriteLine(tabstring + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + ",Invalid," _
+                    savetoit.WriteLine(Items(i).Text + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + ",Invalid," _
                               + Items(i).SubItems(4).Text + "," + Items(i).SubItems(5).Text)
                 End If
                 If savelooksvalid = True Then
                     If Items(i).ForeColor = Color.Blue Then
-                        tabstring = Items(i).Text
                         ' The result field comes from the group, not from subitem 3, so blue rows
                         ' read "Looks Valid" whatever their status text.
-                        savetoit.WriteLine(tabstring + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + ",Looks Valid," _
+                        savetoit.WriteLine(Items(i).Text + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + ",Looks Valid," _
                               + Items(i).SubItems(4).Text + "," + Items(i).SubItems(5).Text)
                     End If
                 End If
             Else
                 If savetestunsuccessful = True Then
-                    tabstring = Items(i).Text
                     ' Untested rows have no subitems 4 or 5, so only four fields are written.
-                    tabstring = tabstring + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + "," + "Not Tested"
-                    savetoit.WriteLine(tabstring)
+                    savetoit.WriteLine(Items(i).Text + "," + Items(i).SubItems(1).Text + "," + Items(i).SubItems(2).Text + "," + "Not Tested")
                 End If
             End If
 
@@ -672,11 +650,7 @@ Public Class SortableListView
     Public Sub savevalidashtml(ByVal filename As String, ByVal savevalid As Boolean, ByVal savebad As Boolean, ByVal savelooksvalid As Boolean, ByVal savetestunsuccessful As Boolean)
 
         Dim i As Integer
-        Dim tabstring As String = ""
-        Dim commanagit As Boolean = False
         Dim savetoit As IO.StreamWriter
-
-        Dim TorF As Boolean = False
 
         savetoit = IO.File.CreateText(filename)
 
@@ -734,48 +708,44 @@ Public Class SortableListView
     Public Sub addall(ByVal extractedemail As String)
 
 
-        Dim positioningstring As String = ","
-        Dim positioningcharacter As Char()
-        positioningcharacter = positioningstring.ToCharArray()
-        Dim olduppertext As String()
+        Dim pieces As String()
 
         ' Each comma-separated piece becomes its own row. An empty piece, as after a trailing
         ' comma, still adds a row with empty text.
-        olduppertext = extractedemail.Split(positioningcharacter)
+        pieces = extractedemail.Split(","c)
 
-        Dim listofitems As String
+        Dim piece As String
         Dim singlepiece As String = ""
         extractedemail = ""
 
-        For Each listofitems In olduppertext
+        For Each piece In pieces
 
-            singlepiece = listofitems
-            singlepiece = Trim(singlepiece)
+            singlepiece = Trim(piece)
 
             Dim mydomain As String = ""
-            Dim myemail As String = ""
+            Dim myname As String = ""
             Dim added As ListViewItem = Items.Add(singlepiece)
 
             If singlepiece.Contains("@") Then
 
                 mydomain = singlepiece.Substring(InStr(singlepiece, "@"))
-                myemail = singlepiece.Substring(0, InStr(singlepiece, "@") - 1)
+                myname = singlepiece.Substring(0, InStr(singlepiece, "@") - 1)
             Else
 
                 ' Without an "@" both subitems get placeholder text, so every new row has exactly
                 ' three columns: address, domain and name.
                 mydomain = "Can't retrieve"
-                myemail = "Can't retrieve"
+                myname = "Can't retrieve"
 
             End If
 
             ' A sorted list inserts the row at its sorted place, so the subitems go to the row itself.
             added.SubItems.Add(mydomain)
-            added.SubItems.Add(myemail)
+            added.SubItems.Add(myname)
 
         Next
 
-        olduppertext = Nothing
+        pieces = Nothing
 
     End Sub
 
@@ -1013,7 +983,6 @@ Public Class SortableListView
     Public Sub deleteselected()
 
         Dim i As Integer
-        Dim singlecount As Integer = 0
         i = 0
 
         If Items.Count > 0 Then
