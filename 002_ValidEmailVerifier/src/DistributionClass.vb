@@ -20,61 +20,61 @@ Public Class DistributionClass
             operatemode = value
         End Set
     End Property
-    Function calculatewithoutreverify(ByVal urllist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer, ByVal totalcount As Integer) As ArrayList
+    Function calculatewithoutreverify(ByVal addresslist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer, ByVal totalcount As Integer) As ArrayList
         Dim templist As New ArrayList
         Select Case operatemode
             Case "verifysyntax"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    If urllist.Nodes(regindex).Cells.Count < 4 Then
-                        templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    If addresslist.Nodes(regindex).Cells.Count < 4 Then
+                        templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                     End If
                 Next
             Case "verifydomain"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    If urllist.Nodes(regindex).Cells.Count > 3 Then
-                        If urllist.Nodes(regindex).Cells(5).Text = "Verify Syntax" Then
-                            templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    If addresslist.Nodes(regindex).Cells.Count > 3 Then
+                        If addresslist.Nodes(regindex).Cells(5).Text = "Verify Syntax" Then
+                            templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                         End If
                     Else
-                        templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                        templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                     End If
                 Next
             Case "verifyemail"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    If urllist.Nodes(regindex).Cells.Count > 3 Then
-                        If urllist.Nodes(regindex).Cells(5).Text <> "Verify Email" Then
-                            templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    If addresslist.Nodes(regindex).Cells.Count > 3 Then
+                        If addresslist.Nodes(regindex).Cells(5).Text <> "Verify Email" Then
+                            templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                         End If
                     Else
-                        templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                        templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                     End If
                 Next
         End Select
         Return templist
     End Function
-    Function calculatewithreverify(ByVal urllist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer, ByVal totalcount As Integer) As ArrayList
+    Function calculatewithreverify(ByVal addresslist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer, ByVal totalcount As Integer) As ArrayList
         Dim templist As New ArrayList
         Select Case operatemode
             Case "verifysyntax"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                 Next
             Case "verifydomain"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                 Next
             Case "verifyemail"
                 For regindex As Integer = arrpos To totalcount Step totalconn
-                    templist.Add(urllist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
+                    templist.Add(addresslist.Nodes(regindex).Text.Replace(",", "") & "," & regindex)
                 Next
         End Select
         Return templist
     End Function
-    Function Calcuatearr(ByVal urllist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer) As Chilkat.StringArray
+    Function Calculatearr(ByVal addresslist As AdvTree, ByVal arrpos As Integer, ByVal totalconn As Integer) As Chilkat.StringArray
         Dim isreverif As Boolean = My.Settings.reverification
         Dim templist As New ArrayList
         Try
-            Dim totalcount As Integer = urllist.Nodes.Count - 1
+            Dim totalcount As Integer = addresslist.Nodes.Count - 1
             If limitlicense = True AndAlso totalcount > limitcount Then
                 totalcount = limitcount
             End If
@@ -82,16 +82,16 @@ Public Class DistributionClass
 
 
             If isreverif = True Then ''not reverify
-                templist = calculatewithoutreverify(urllist, arrpos, totalconn, totalcount)
+                templist = calculatewithoutreverify(addresslist, arrpos, totalconn, totalcount)
             Else
-                templist = calculatewithreverify(urllist, arrpos, totalconn, totalcount)
+                templist = calculatewithreverify(addresslist, arrpos, totalconn, totalcount)
             End If
         Catch ex As Exception
             templist = New ArrayList
         End Try
-        Calcuatearr = New Chilkat.StringArray
+        Calculatearr = New Chilkat.StringArray
         For Each item As String In templist
-            Calcuatearr.Append(item)
+            Calculatearr.Append(item)
         Next
     End Function
 

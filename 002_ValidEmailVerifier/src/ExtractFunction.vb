@@ -2,16 +2,13 @@ Imports DevComponents.AdvTree
 Imports Chilkat.StringArray
 Imports System.Text.RegularExpressions
 Public Class ExtractFunction
-    Public Function Extractregularexpression(ByVal sha As String) As System.Text.RegularExpressions.MatchCollection
+    Public Function Extractregularexpression(ByVal text As String) As System.Text.RegularExpressions.MatchCollection
         Dim reg As New Regex("\b[\d._a-z-]+@[\d.a-z-]+\.[a-z]{2,6}", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        Dim ma As System.Text.RegularExpressions.MatchCollection
-        ma = reg.Matches(sha)
 
-        Return ma
+        Return reg.Matches(text)
     End Function
 
     Public Sub Startextraction(ByVal filename As String, ByVal adv As AdvTree, Optional ByVal opermode As Integer = 0)
-        Dim nodarr As New List(Of Node)
         Dim extractarr As New Chilkat.StringArray
         Dim readarray As New Chilkat.StringArray
         Dim mc As System.Text.RegularExpressions.MatchCollection

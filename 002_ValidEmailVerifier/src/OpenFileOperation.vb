@@ -6,7 +6,6 @@ Public Class OpenFileOperation
     End Sub
 
     Public Sub Openfileinback(ByVal filename As String, ByVal adv As AdvTree)
-        Dim nodes As New List(Of Node)
         Dim emails As New Chilkat.StringArray
         ' Unique drops repeated lines, so each address reaches the tree only once.
         emails.Unique = True
@@ -20,13 +19,10 @@ Public Class OpenFileOperation
     End Sub
 
     Public Sub Openfilefromdata(ByVal filename As String, ByVal adv As AdvTree)
-        Dim nodes As New List(Of Node)
-        Dim items As New List(Of ListViewItem)
         Dim emails As New Chilkat.StringArray
         ' Duplicate cell values are dropped before import.
         emails.Unique = True
-        Dim table As New DataTable
-        table = Importfromexcelfile(filename)
+        Dim table As DataTable = Importfromexcelfile(filename)
         For Each row As DataRow In table.Rows
             emails.Append(row("F1").ToString)
         Next

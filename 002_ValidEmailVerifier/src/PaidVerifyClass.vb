@@ -80,24 +80,24 @@ Public Class PaidVerifyClass
     ''' anything else.
     ''' </summary>
     Public Function Getmodifiedresultspec(ByVal resulttext As String, ByVal emailid As String) As String
-        Dim newn As String
+        Dim resultspec As String
         If resulttext.Contains("Result-valid.") Then
 
-            newn = "400 <b>Checking " + emailid + "</b><br/>" + resulttext
-            newn += "<br/>seems to be valid"
+            resultspec = "400 <b>Checking " + emailid + "</b><br/>" + resulttext
+            resultspec += "<br/>seems to be valid"
 
         ElseIf resulttext.Contains("Result-notvalid.") Then
 
-            newn = "420 <b>Checking " + emailid + "</b><br/>" + resulttext
-            newn += "<br/>seems to be invalid"
+            resultspec = "420 <b>Checking " + emailid + "</b><br/>" + resulttext
+            resultspec += "<br/>seems to be invalid"
 
 
         Else
 
-            newn = "220 <b>Checking " + emailid + "</b><br/>Test Unsuccessful.<hr/>"
+            resultspec = "220 <b>Checking " + emailid + "</b><br/>Test Unsuccessful.<hr/>"
 
         End If
-        Return newn
+        Return resultspec
 
 
     End Function

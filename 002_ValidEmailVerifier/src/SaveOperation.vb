@@ -28,7 +28,7 @@ Module SaveOperation
     ''' </summary>
     Public Function getdesirednodes(ByVal getvalid As Boolean, ByVal getinvalid As Boolean, ByVal getunsuccessful As Boolean, ByVal getunchecked As Boolean) As NodeCollection
         Dim q As Node
-        Dim invalidnodes As New NodeCollection
+        Dim desirednodes As New NodeCollection
         Dim condition As Chilkat.StringArray
 
         condition = New StringArray
@@ -45,16 +45,16 @@ Module SaveOperation
         For Each q In Form1.AdvTree1.Nodes
             If q.DataKeyString <> "" Then
                 If condition.Contains(q.DataKeyString) Then
-                    invalidnodes.Add(q)
+                    desirednodes.Add(q)
                 End If
             Else
 
                 If getunchecked = True Then
-                    invalidnodes.Add(q)
+                    desirednodes.Add(q)
                 End If
             End If
         Next
-        Return invalidnodes
+        Return desirednodes
 
 
     End Function
@@ -94,9 +94,7 @@ Module SaveOperation
     ''' or the options are not confirmed. It can also return an empty collection when no node
     ''' matches.
     ''' </summary>
-    Public Function savestep1(ByVal dialogtitle As String, ByVal fil As String) As NodeCollection
-        Dim nc As NodeCollection
-
+    Public Function savestep1(ByVal dialogtitle As String, ByVal filefilter As String) As NodeCollection
         ' The license is checked before the count, so free users see the upgrade prompt even on an
         ' empty list.
         If checklicensebeforesaving() = False Then
@@ -109,7 +107,7 @@ Module SaveOperation
         Form1.SaveFileDialog1.Title = dialogtitle
         ' Clearing the name keeps the previous export's file from being offered again.
         Form1.SaveFileDialog1.FileName = ""
-        Form1.SaveFileDialog1.Filter = fil
+        Form1.SaveFileDialog1.Filter = filefilter
         If Form1.SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
             Return Nothing
         Else
@@ -118,10 +116,8 @@ Module SaveOperation
             If Form1.Saveoptionvalue <> 1 Then
                 Return Nothing
             End If
-            nc = New NodeCollection
             ' The checkboxes map in order to valid, invalid, unsuccessful and unchecked.
-            nc = getdesirednodes(SaveOption.CheckBox1.Checked, SaveOption.CheckBox2.Checked, SaveOption.CheckBox3.Checked, SaveOption.CheckBox4.Checked)
-            Return nc
+            Return getdesirednodes(SaveOption.CheckBox1.Checked, SaveOption.CheckBox2.Checked, SaveOption.CheckBox3.Checked, SaveOption.CheckBox4.Checked)
         End If
 
     End Function

@@ -44,11 +44,11 @@ Public Class Verify100Free
             distri100.opermode = "verifyemail"
             ' Worker k gets rows k, k + 5, k + 10 and so on; each entry "address,row" names the row
             ' that the ProgressChanged handlers write its result to, so skipped rows move nothing.
-            arr1 = distri100.calcuatearr(Form1.AdvTree1, 0, 5)
-            arr2 = distri100.calcuatearr(Form1.AdvTree1, 1, 5)
-            arr3 = distri100.calcuatearr(Form1.AdvTree1, 2, 5)
-            arr4 = distri100.calcuatearr(Form1.AdvTree1, 3, 5)
-            arr5 = distri100.calcuatearr(Form1.AdvTree1, 4, 5)
+            arr1 = distri100.calculatearr(Form1.AdvTree1, 0, 5)
+            arr2 = distri100.calculatearr(Form1.AdvTree1, 1, 5)
+            arr3 = distri100.calculatearr(Form1.AdvTree1, 2, 5)
+            arr4 = distri100.calculatearr(Form1.AdvTree1, 3, 5)
+            arr5 = distri100.calculatearr(Form1.AdvTree1, 4, 5)
             MsgBox("You are using free version" & vbNewLine & "Free version can perform 100% verification for the first 20 email ID in the list.")
             updateverify100.starttimer()
             ' A worker is started only when it has work; with three rows, worker4 and worker5
@@ -90,22 +90,22 @@ Public Class Verify100Free
             e.Cancel = True
             bw.CancelAsync()
         End If
-        Dim sin As Chilkat.StringArray
-        sin = e.Argument
+        Dim emails As Chilkat.StringArray
+        emails = e.Argument
         Dim falobj As New Fal
         Dim v1 As New FreeVerify
-        For i = 0 To sin.Count - 1
+        For i = 0 To emails.Count - 1
             ' cancelflag is refreshed only in the ProgressChanged handlers, so a cancel is seen
             ' after the next report arrives.
             If cancelflag = True Then Exit For
             Dim ematchflag As String = Nothing
-            Dim email As String = sin.GetString(i)
+            Dim email As String = emails.GetString(i)
             ematchflag = falobj.checkrules(email)
             ' Index 1 is read only when index 0 is "checked", so a "checked" result must have at
             ' least two comma-separated fields.
-            Dim s3() As String = ematchflag.Split(",")
-            If s3(0) = "checked" Then
-                If LCase(s3(1)) = "valid" Then
+            Dim ruleparts() As String = ematchflag.Split(",")
+            If ruleparts(0) = "checked" Then
+                If LCase(ruleparts(1)) = "valid" Then
                     ' An address the rules already mark valid still gets a result, but the full
                     ' check is not run for it.
                     bw.ReportProgress(i, "400|Did not retrieve")
@@ -130,18 +130,18 @@ skipper:
             e.Cancel = True
             bw.CancelAsync()
         End If
-        Dim sin As Chilkat.StringArray
-        sin = e.Argument
+        Dim emails As Chilkat.StringArray
+        emails = e.Argument
         Dim falobj As New Fal
         Dim v2 As New FreeVerify
-        For i = 0 To sin.Count - 1
+        For i = 0 To emails.Count - 1
             If cancelflag = True Then Exit For
             Dim ematchflag As String = Nothing
-            Dim email As String = sin.GetString(i)
+            Dim email As String = emails.GetString(i)
             ematchflag = falobj.checkrules(email)
-            Dim s3() As String = ematchflag.Split(",")
-            If s3(0) = "checked" Then
-                If LCase(s3(1)) = "valid" Then
+            Dim ruleparts() As String = ematchflag.Split(",")
+            If ruleparts(0) = "checked" Then
+                If LCase(ruleparts(1)) = "valid" Then
                     bw.ReportProgress(i, "400|Did not retrieve")
                 Else
                     bw.ReportProgress(i, "420")
@@ -162,18 +162,18 @@ skipper:
             e.Cancel = True
             bw.CancelAsync()
         End If
-        Dim sin As Chilkat.StringArray
-        sin = e.Argument
+        Dim emails As Chilkat.StringArray
+        emails = e.Argument
         Dim falobj As New Fal
         Dim v3 As New FreeVerify
-        For i = 0 To sin.Count - 1
+        For i = 0 To emails.Count - 1
             If cancelflag = True Then Exit For
             Dim ematchflag As String = Nothing
-            Dim email As String = sin.GetString(i)
+            Dim email As String = emails.GetString(i)
             ematchflag = falobj.checkrules(email)
-            Dim s3() As String = ematchflag.Split(",")
-            If s3(0) = "checked" Then
-                If LCase(s3(1)) = "valid" Then
+            Dim ruleparts() As String = ematchflag.Split(",")
+            If ruleparts(0) = "checked" Then
+                If LCase(ruleparts(1)) = "valid" Then
                     bw.ReportProgress(i, "400|Did not retrieve")
                 Else
                     bw.ReportProgress(i, "420")
@@ -194,18 +194,18 @@ skipper:
             e.Cancel = True
             bw.CancelAsync()
         End If
-        Dim sin As Chilkat.StringArray
-        sin = e.Argument
+        Dim emails As Chilkat.StringArray
+        emails = e.Argument
         Dim falobj As New Fal
         Dim v4 As New FreeVerify
-        For i = 0 To sin.Count - 1
+        For i = 0 To emails.Count - 1
             If cancelflag = True Then Exit For
             Dim ematchflag As String = Nothing
-            Dim email As String = sin.GetString(i)
+            Dim email As String = emails.GetString(i)
             ematchflag = falobj.checkrules(email)
-            Dim s3() As String = ematchflag.Split(",")
-            If s3(0) = "checked" Then
-                If LCase(s3(1)) = "valid" Then
+            Dim ruleparts() As String = ematchflag.Split(",")
+            If ruleparts(0) = "checked" Then
+                If LCase(ruleparts(1)) = "valid" Then
                     bw.ReportProgress(i, "400|Did not retrieve")
                 Else
                     bw.ReportProgress(i, "420")
@@ -226,19 +226,19 @@ skipper:
             e.Cancel = True
             bw.CancelAsync()
         End If
-        Dim sin As Chilkat.StringArray
-        sin = e.Argument
+        Dim emails As Chilkat.StringArray
+        emails = e.Argument
         Dim falobj As New Fal
         Dim v5 As New FreeVerify
 
-        For i = 0 To sin.Count - 1
+        For i = 0 To emails.Count - 1
             If cancelflag = True Then Exit For
             Dim ematchflag As String = Nothing
-            Dim email As String = sin.GetString(i)
+            Dim email As String = emails.GetString(i)
             ematchflag = falobj.checkrules(email)
-            Dim s3() As String = ematchflag.Split(",")
-            If s3(0) = "checked" Then
-                If LCase(s3(1)) = "valid" Then
+            Dim ruleparts() As String = ematchflag.Split(",")
+            If ruleparts(0) = "checked" Then
+                If LCase(ruleparts(1)) = "valid" Then
                     bw.ReportProgress(i, "400|Did not retrieve")
                 Else
                     bw.ReportProgress(i, "420")

@@ -37,7 +37,7 @@ Public Class Verify100Paid
         distributionclass.limitedlicense = False
         distributionclass.opermode = "verifyemail"
         ' arr2 to arr5 are not refilled here. Each worker starts only when its array is non-empty.
-        arr1 = distributionclass.calcuatearr(Form1.AdvTree1, 0, 1) ' for worker1
+        arr1 = distributionclass.calculatearr(Form1.AdvTree1, 0, 1) ' for worker1
 
         updateverify100.starttimer()
 
@@ -283,7 +283,7 @@ Public Class Verify100Paid
         SyncLock updateverify100
 
             ' The entry at worker1's index names its list row after the comma, so rows skipped by
-            ' calcuatearr move nothing.
+            ' calculatearr move nothing.
             updateverify100.updateresult(CInt(arr1.GetString(e.ProgressPercentage).Split(",")(1)), e.UserState.ToString)
         End SyncLock
         cancelflag = Form1.cancelflag

@@ -279,8 +279,8 @@ Public Class VerifyServerInsert
             ' The status is the second-to-last character; for a 12-character value that is
             ' Substring(10, 1). CInt throws on a non-digit, and a value shorter than 2 characters
             ' makes Substring throw. Either one rolls back the whole transaction.
-            Dim strip As String = value.Substring(value.Length - 2, 1)
-            resultstatus = CInt(strip)
+            Dim statusdigit As String = value.Substring(value.Length - 2, 1)
+            resultstatus = CInt(statusdigit)
             Dim placeholder As String = "@e" + CStr(index)
             index += 1
             If statement = "" Then
