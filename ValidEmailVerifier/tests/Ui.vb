@@ -61,9 +61,15 @@ Public Module Ui
                    End Function)
     End Function
 
+    ''' <summary>True while no message box or dialog is open.</summary>
+    Public Function NoDialogOpen() As Boolean
+        Return Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal)
+    End Function
+
     ''' <summary>The main window with an empty list; no messages yet, dialogs closed, questions answered No.</summary>
     Public Function Reset() As Form1
         Dim form = Main()
+        WaitFor(AddressOf NoDialogOpen)
         Run(Sub() form.Newdeleteall())
         Messages.Clear()
         OnDialog = Nothing

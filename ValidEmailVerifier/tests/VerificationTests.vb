@@ -14,7 +14,7 @@ Public Class VerificationTests
     End Function
 
     Private Shared Sub WaitUntilIdle(ByVal form As Form1)
-        Ui.WaitFor(Function() form.ButtonItem14.Text = "Status: Idle" AndAlso form.RibbonTabItem1.Visible)
+        Ui.WaitFor(Function() form.ButtonItem14.Text = "Status: Idle" AndAlso form.RibbonTabItem1.Visible AndAlso Ui.NoDialogOpen())
     End Sub
 
     <Fact>
